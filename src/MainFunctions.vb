@@ -1,0 +1,183 @@
+Imports System.IO
+
+Public Class TraceLog
+    Private mName As String
+    Private mBackname As String
+    Private mTrace As StreamWriter
+    Private mBackup As StreamWriter
+
+    Sub New(ByVal Name As String)
+        mName = Name
+    End Sub
+
+    ''' <summary>
+    ''' Path is joined directly, so it must end with a separator.
+    ''' </summary>
+    Sub Initialize(ByVal Path As String)
+        mName = Path + mName + ".Trace"
+        mBackname = Path + mName + "Last.Trace"
+
+        ' StreamWriter replaces any existing trace file.
+        mTrace = New StreamWriter(mName)
+    End Sub
+
+End Class
+
+Public Class MPGhandler
+    Inherits Editor.AbstractMediaHandler
+
+    Sub New(ByVal InputFile As String)
+        MyBase.New(InputFile)
+        mConverter = "mpgtx "
+    End Sub
+
+    Overrides ReadOnly Property Extension(Optional ByVal LongForm As Boolean = False) As String
+        Get
+            If LongForm = True Then
+                Return "MPEG Files"
+            Else
+                Return ".mpg"
+            End If
+        End Get
+    End Property
+
+    Overrides Function Save(ByVal Filename As String, ByVal Segments() As Segment, ByVal rtfBox As RichTextBox, Optional ByVal Mode As AbstractMediaHandler.Mode = Editor.AbstractMediaHandler.Mode.SaveSelected) As Boolean
+        Dim Result As Boolean
+        ' This runs before any command is built from mInFile, mOutFile and mSegments.
+        MyBase.Save(Filename, Segments, rtfBox, AbstractMediaHandler.Mode.SaveSelected)
+
+        RunConverter("-i " + ControlChars.Quote + mInFile + ControlChars.Quote, rtfBox, True)
+        RunConverter(GetSaveCommand, rtfBox, False)
+
+        ' Success needs an output file that exists and is not empty; otherwise Result stays False.
+        If File.Exists(mOutFile) Then
+            RunConverter("-i " + ControlChars.Quote + mOutFile + ControlChars.Quote, rtfBox, True)
+            Dim info As New System.IO.FileInfo(mOutFile)
+            If info.Length > 0 Then
+                Return True
+            End If
+        End If
+
+        Return Result
+    End Function
+
+    Overrides Function Join(ByVal InFiles() As String, ByVal OutFile As String, ByVal rtfbox As System.Windows.Forms.RichTextBox) As Boolean
+        Dim Result As Boolean
+        Dim Counter As Integer
+
+        MyBase.Join(InFiles, OutFile, rtfbox)
+
+        For Counter = 0 To UBound(InFiles)
+            RunConverter("-i " + ControlChars.Quote + InFiles(Counter) + ControlChars.Quote, rtfbox, True)
+        Next
+
+        RunConverter(GetFileJoinCommand, rtfbox, True)
+
+        If File.Exists(mOutFile) Then
+            RunConverter("-i " + ControlChars.Quote + mOutFile + ControlChars.Quote, rtfbox, True)
+
+            Dim info As New System.IO.FileInfo(mOutFile)
+            If info.Length > 0 Then
+                Return True
+            End If
+        End If
+
+        Return Result
+    End Function
+
+    Private Function GetSaveCommand() As String
+        Dim Result As String
+        Dim Segment As Segment
+
+        Result = "-j " + ControlChars.Quote + mInFile + ControlChars.Quote
+
+        For Each Segment In mSegments
+            ' Each segment adds a range such as " [00:00.010-01:30.000]", in the order of
+            ' mSegments.
+            Result = Result + " [" + CFmt(Segment.Start) + "-" + CFmt(Segment.Finish) + "]"
+        Next
+
+        Result = Result + " -o " + ControlChars.Quote + mOutFile + ControlChars.Quote + " -f"
+        Return Result
+    End Function
+
+    Private Function CFmt(ByVal DblTime As Double) As String
+        Dim CTime As DateTime
+
+        ' A zero time is written as 0.01 s, so a segment starting at the beginning becomes
+        ' "00:00.010".
+        If DblTime = 0 Then DblTime = 0.01
+
+        ' Seconds become a fraction of a day, e.g. 3725.5 / 86400 gives "01:02:05.500" below and
+        ' 90 gives "01:30.000".
+        CTime = DateTime.FromOADate(DblTime / 86400)
+        If DblTime >= 3600 Then
+            Return CTime.ToString("HH:mm:ss.fff")
+        Else
+            Return CTime.ToString("mm:ss.fff")
+        End If
+    End Function
+
+    Private Function GetFileJoinCommand() As String
+        Dim Result As String
+        Dim Counter As Integer
+
+        Result = "-j "
+
+        For Counter = 0 To UBound(mJoinFiles)
+            Result = Result + ControlChars.Quote + mJoinFiles(Counter) + ControlChars.Quote + " "
+        Next
+
+        Result = Result + " -o " + ControlChars.Quote + mOutFile + ControlChars.Quote + " -f"
+        Return Result
+    End Function
+End Class
+
+Public Class MediaTypes
+    Public Structure Format
+        Dim Name As String
+        Dim Extensions() As String
+    End Structure
+
+    Public Formats(1) As Format
+
+    Sub New()
+        Formats(0) = New Format
+        With Formats(0)
+            .Name = "Windows Media Format"
+            ReDim .Extensions(1)
+            .Extensions(0) = ".wmv"
+            .Extensions(1) = ".asf"
+        End With
+        Formats(1) = New Format
+        With Formats(1)
+            .Name = "MPEG Format"
+            ReDim .Extensions(1)
+            .Extensions(0) = ".mpg"
+            .Extensions(1) = ".mpeg"
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Returns the first matching format; with no match it returns an empty Format whose Extensions
+    ''' is Nothing.
+    ''' </summary>
+    Function FindFormat(ByVal Extension As String) As Format
+        Dim Counter As Integer
+        For Counter = 0 To UBound(Formats)
+            ' Array.IndexOf is case-sensitive, so ".MPG" matches no format.
+            If Array.IndexOf(Formats(Counter).Extensions, Extension) > -1 Then
+                Return Formats(Counter)
+            End If
+        Next
+    End Function
+
+    Function ExtSupported(ByVal SelectedFormat As Format, ByVal Extension As String) As Boolean
+        ' Array.IndexOf throws on a Nothing Extensions array, as in an empty Format.
+        If Array.IndexOf(SelectedFormat.Extensions, Extension) > -1 Then
+            ExtSupported = True
+        Else
+            ExtSupported = False
+        End If
+    End Function
+End Class
