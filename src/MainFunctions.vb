@@ -181,3 +181,82 @@ Public Class MediaTypes
         End If
     End Function
 End Class
+
+Public Class ASFhandler
+    Inherits Editor.AbstractMediaHandler
+
+    Sub New(ByVal InputFile As String)
+        MyBase.New(InputFile)
+        mConverter = "ffmpeg "
+    End Sub
+
+    Overrides ReadOnly Property Extension(Optional ByVal LongForm As Boolean = False) As String
+        Get
+            If LongForm = True Then
+                Return "Windows Media Files"
+            Else
+                Return ".wmv"
+            End If
+        End Get
+    End Property
+
+    Overrides Function Save(ByVal Filename As String, ByVal Segments() As Segment, ByVal rtfBox As RichTextBox, Optional ByVal Mode As AbstractMediaHandler.Mode = Editor.AbstractMediaHandler.Mode.SaveSelected) As Boolean
+        MyBase.Save(Filename, Segments, rtfBox, AbstractMediaHandler.Mode.SaveSelected)
+        RunConverter(GetSaveCommand, rtfBox, True)
+        Return OutputWritten()
+    End Function
+
+    Overrides Function Join(ByVal InFiles() As String, ByVal OutFile As String, ByVal rtfbox As System.Windows.Forms.RichTextBox) As Boolean
+        MyBase.Join(InFiles, OutFile, rtfbox)
+        RunConverter(GetFileJoinCommand, rtfbox, True)
+        Return OutputWritten()
+    End Function
+
+    Private Function OutputWritten() As Boolean
+        ' Success needs an output file that exists and is not empty.
+        If File.Exists(mOutFile) Then
+            Return New FileInfo(mOutFile).Length > 0
+        End If
+    End Function
+
+    Private Function GetSaveCommand() As String
+        Dim Result As String
+        Dim Segment As Segment
+
+        ' Each segment is read as an input of its own, e.g. " -ss 1.5 -to 3 -i "in.wmv"".
+        Result = "-y"
+        For Each Segment In mSegments
+            Result = Result + " -ss " + Trim(Str(Segment.Start)) + " -to " + Trim(Str(Segment.Finish)) + _
+                     " -i " + ControlChars.Quote + mInFile + ControlChars.Quote
+        Next
+
+        Return Result + GetConcatOutput(mSegments.Length)
+    End Function
+
+    Private Function GetFileJoinCommand() As String
+        Dim Result As String
+        Dim Counter As Integer
+
+        Result = "-y"
+        For Counter = 0 To UBound(mJoinFiles)
+            Result = Result + " -i " + ControlChars.Quote + mJoinFiles(Counter) + ControlChars.Quote
+        Next
+
+        Return Result + GetConcatOutput(mJoinFiles.Length)
+    End Function
+
+    Private Function GetConcatOutput(ByVal Inputs As Integer) As String
+        Dim Result As String
+        Dim Counter As Integer
+
+        ' The inputs' video and sound follow each other in their order, e.g. for two
+        ' "[0:v][0:a][1:v][1:a]concat=n=2:v=1:a=1".
+        Result = " -filter_complex " + ControlChars.Quote
+        For Counter = 0 To Inputs - 1
+            Result = Result + "[" + CStr(Counter) + ":v][" + CStr(Counter) + ":a]"
+        Next
+        Result = Result + "concat=n=" + CStr(Inputs) + ":v=1:a=1" + ControlChars.Quote
+
+        Return Result + " " + ControlChars.Quote + mOutFile + ControlChars.Quote
+    End Function
+End Class
