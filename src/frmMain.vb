@@ -888,6 +888,9 @@ Public Class frmMain
   End Function
 
   Private Sub chkAuto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAuto.CheckedChanged
+    ' The designer's default raises this before Load has read the stored setting; it must not
+    ' overwrite that setting.
+    If Not IsHandleCreated Then Exit Sub
     SaveSetting("Movica", "Joining", "AutoDetect", chkAuto.Checked.ToString)
   End Sub
 
@@ -1171,7 +1174,7 @@ Public Class frmMain
     Dim Elements() As String
     Dim item As ListViewItem
     '
-    mReader = New StreamReader(mPath & "EditLast.Trace.")
+    mReader = New StreamReader(mPath & "EditLast.Trace")
     lvPositions.Items.Clear()
     Do
       aLine = mReader.ReadLine()

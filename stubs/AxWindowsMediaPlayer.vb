@@ -66,6 +66,8 @@ Namespace AxWMPLib
             End Get
             Set(ByVal Value As String)
                 [stop]()
+                mClock.Enabled = False
+                mPosition = 0
                 mURL = Value
                 mMedia = Nothing
                 If Value = "" Then
