@@ -53,6 +53,35 @@ Public Class MainWindow
         Return List("lvPositions").Items.Cast(Of ListViewItem).Select(Function(i) String.Join("-", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Fills the segment list with lines such as "00:01.000-00:03.000".
+    ''' </summary>
+    Sub SetSegments(ByVal ParamArray Lines() As String)
+        List("lvPositions").Items.Clear()
+        For Each Line As String In Lines
+            List("lvPositions").Items.Add(New ListViewItem(Line.Split("-"c)))
+        Next
+    End Sub
+
+    Function TraceFile(ByVal Name As String) As String()
+        Using Reader As New IO.StreamReader(New IO.FileStream(AppDomain.CurrentDomain.BaseDirectory & Name, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+            Return Reader.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.TrimEnd(vbCr(0))).ToArray()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Pumps events while the player plays, at most Seconds, and returns the positions seen.
+    ''' </summary>
+    Function PlayedPositions(ByVal Seconds As Double) As List(Of Double)
+        Dim Seen As New List(Of Double)
+        Dim Until As Date = Date.Now.AddSeconds(Seconds)
+        Do While Player.playState = WMPLib.WMPPlayState.wmppsPlaying AndAlso Date.Now < Until
+            Seen.Add(Player.Ctlcontrols.currentPosition)
+            Pump(0.02)
+        Loop
+        Return Seen
+    End Function
+
     Function [Call](ByVal Name As String, ByVal ParamArray Args() As Object) As Object
         Return Invoke(Form, Name, Args)
     End Function
