@@ -177,7 +177,9 @@ Public Class Answerer
                 Dialog.DialogResult = CType(Answer, DialogResult)
             ElseIf TypeOf Answer Is String Then
                 Find(Of ComboBox)(Dialog, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = CStr(Answer)
-                Find(Of Button)(Dialog, Function(b) b.Text.Contains("Open") OrElse b.Text.Contains("Save")).PerformClick()
+                ' Clicked once this tick has ended, so that a dialog it opens is answered too.
+                Dim Accept As Button = Find(Of Button)(Dialog, Function(b) b.Text.Contains("Open") OrElse b.Text.Contains("Save"))
+                Dialog.BeginInvoke(New Action(AddressOf Accept.PerformClick))
             Else
                 Messages.Add(String.Join("|", {Dialog.Text}.Concat(Dialog.Controls.Cast(Of Control).Select(Function(c) c.Text))))
                 Dialog.DialogResult = CType(Answer, DialogResult)
@@ -204,15 +206,21 @@ End Class
 ''' </summary>
 Public Module Media
     Function Make(ByVal Name As String, Optional ByVal Seconds As Integer = 10) As String
-        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
-        Dim File As String = IO.Path.Combine(IO.Directory.CreateDirectory(Folder).FullName, Name)
+        Dim File As String = NewFile(Name)
         Dim Codecs As String = If(Name.EndsWith(".wmv"), "-c:v wmv2 -c:a wmav2", "-c:v mpeg1video -c:a mp2 -f mpeg")
         Run("ffmpeg", "-v error -f lavfi -i testsrc=duration=" & Seconds & ":size=160x120:rate=25 -f lavfi -i sine=duration=" & Seconds & " " & Codecs & " """ & File & """")
         Return File
     End Function
 
-    Function Duration(ByVal File As String) As Double
-        Return Val(Run("ffprobe", "-v error -show_entries format=duration -of csv=p=0 """ & File & """"))
+    ''' <summary>
+    ''' How long a video made here lasts, counted in its frames at 25 a second.
+    ''' </summary>
+    Function Seconds(ByVal File As String) As Double
+        Return Val(Run("ffprobe", "-v error -count_packets -select_streams v -show_entries stream=nb_read_packets -of csv=p=0 """ & File & """")) / 25
+    End Function
+
+    Function NewFile(ByVal Name As String) As String
+        Return IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName, Name)
     End Function
 
     Function Run(ByVal Command As String, ByVal Arguments As String) As String
