@@ -226,11 +226,16 @@ Public Class ASFhandler
         ' Each segment is read as an input of its own, e.g. " -ss 1.5 -to 3 -i "in.wmv"".
         Result = "-y"
         For Each Segment In mSegments
-            Result = Result + " -ss " + Trim(Str(Segment.Start)) + " -to " + Trim(Str(Segment.Finish)) + _
+            Result = Result + " -ss " + CFmt(Segment.Start) + " -to " + CFmt(Segment.Finish) + _
                      " -i " + ControlChars.Quote + mInFile + ControlChars.Quote
         Next
 
         Return Result + GetConcatOutput(mSegments.Length)
+    End Function
+
+    Private Function CFmt(ByVal DblTime As Double) As String
+        ' ffmpeg reads seconds with a point and a leading digit, such as "0.15", in any culture.
+        Return DblTime.ToString("0.###", Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Private Function GetFileJoinCommand() As String

@@ -2,11 +2,11 @@ Public Class ConverterTests
 
     <Theory>
     <InlineData("clip.mpg", "mpgtx -j ")>
-    <InlineData("clip.wmv", "ffmpeg -y -ss 1 -to 3 ")>
+    <InlineData("clip.wmv", "ffmpeg -y -ss 0.5 -to 3 ")>
     Sub SaveSelectedKeepsTheSegmentsAndDeleteSelectedTheRest(ByVal Name As String, ByVal Command As String)
         Using App As New MainWindow
             App.Open(Make(Name))
-            App.SetSegments("00:01.000-00:03.000", "00:05.000-00:07.500")
+            App.SetSegments("00:00.500-00:03.000", "00:05.000-00:07.000")
             Dim Kept As String = NewFile(Name)
             Using New Answerer(Kept)
                 App.Menu("mnuSave")
