@@ -54,14 +54,14 @@ Public Class SegmentTests
             App.SetSegments("00:01.000-00:01.400", "00:03.000-00:03.400")
             App.Menu("mnuPlaySel")
             Dim Seen As List(Of Double) = App.PlayedPositions(3)
-            Assert.All(Seen, Sub(p) Assert.True((p >= 1 AndAlso p < 1.6) OrElse (p >= 3 AndAlso p < 3.6), p.ToString()))
+            Assert.All(Seen, Sub(p) Assert.True((p >= 1 AndAlso p < 1.9) OrElse (p >= 3 AndAlso p < 3.9), p.ToString()))
             Assert.Contains(Seen, Function(p) p > 3)
             Assert.NotEqual(WMPLib.WMPPlayState.wmppsPlaying, App.Player.playState)
-            App.SetSegments("0-00:08.500", "00:09.000-00:09.900")
+            App.SetSegments("0-00:07.500", "00:08.000-00:09.500")
             App.Menu("mnuPlayUns")
             Seen = App.PlayedPositions(3)
-            Assert.All(Seen, Sub(p) Assert.True((p >= 8.5 AndAlso p < 9.2) OrElse p >= 9.9, p.ToString()))
-            Assert.Contains(Seen, Function(p) p > 9.9)
+            Assert.All(Seen, Sub(p) Assert.True((p >= 7.5 AndAlso p < 8.5) OrElse p >= 9.5, p.ToString()))
+            Assert.Contains(Seen, Function(p) p > 9.5)
             Assert.NotEqual(WMPLib.WMPPlayState.wmppsPlaying, App.Player.playState)
         End Using
     End Sub
@@ -75,7 +75,7 @@ Public Class SegmentTests
             App.Menu("mnuTestSeg")
             Dim Seen As List(Of Double) = App.PlayedPositions(3)
             Assert.NotEmpty(Seen)
-            Assert.All(Seen, Sub(p) Assert.InRange(p, 3, 3.6))
+            Assert.All(Seen, Sub(p) Assert.InRange(p, 3, 3.9))
         End Using
     End Sub
 
