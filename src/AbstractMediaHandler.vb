@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' A part of the media to keep, from Start to Finish in seconds.
 ''' </summary>

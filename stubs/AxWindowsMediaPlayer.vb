@@ -40,12 +40,13 @@ Namespace AxWMPLib
         Private mSettings As New WMPLib.IWMPSettings
         Private mOpenState As WMPLib.WMPOpenState = WMPLib.WMPOpenState.wmposUndefined
         Private mPlayState As WMPLib.WMPPlayState = WMPLib.WMPPlayState.wmppsUndefined
-        Private WithEvents mClock As New Timer
+        Private WithEvents mClock As New Timer With {.Interval = 50}
 
         Public Event OpenStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_OpenStateChangeEvent)
         Public Event PlayStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_PlayStateChangeEvent)
         Public Event PositionChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_PositionChangeEvent)
         Public Event MediaError(ByVal sender As Object, ByVal e As _WMPOCXEvents_MediaErrorEvent)
+        ' Never raised: the editor's window previews the keys itself.
         Public Event KeyUpEvent(ByVal sender As Object, ByVal e As _WMPOCXEvents_KeyUpEvent)
 
         Public Property ContainingControl As ContainerControl
@@ -155,7 +156,6 @@ Namespace AxWMPLib
         Public Sub play()
             If mMedia Is Nothing Then Exit Sub
             mLastTick = Date.Now
-            mClock.Interval = 50
             mClock.Enabled = True
             SetPlayState(WMPLib.WMPPlayState.wmppsPlaying)
         End Sub

@@ -205,10 +205,10 @@ End Class
 ''' Videos made by ffmpeg: 10 s of test picture and a tone, each in a new folder of its own.
 ''' </summary>
 Public Module Media
-    Function Make(ByVal Name As String, Optional ByVal Seconds As Integer = 10) As String
+    Function Make(ByVal Name As String) As String
         Dim File As String = NewFile(Name)
         Dim Codecs As String = If(Name.EndsWith(".wmv"), "-c:v wmv2 -c:a wmav2", "-c:v mpeg1video -c:a mp2 -f mpeg")
-        Run("ffmpeg", "-v error -f lavfi -i testsrc=duration=" & Seconds & ":size=160x120:rate=25 -f lavfi -i sine=duration=" & Seconds & " " & Codecs & " """ & File & """")
+        Run("ffmpeg", "-v error -f lavfi -i testsrc=duration=10:size=160x120:rate=25 -f lavfi -i sine=duration=10 " & Codecs & " """ & File & """")
         Return File
     End Function
 
