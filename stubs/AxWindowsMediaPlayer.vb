@@ -67,6 +67,7 @@ Namespace AxWMPLib
             End Get
             Set(ByVal Value As String)
                 [stop]()
+                ' The stop's handlers may have played on; the new media starts still, at 0.
                 mClock.Enabled = False
                 mPosition = 0
                 mURL = Value
