@@ -132,6 +132,15 @@ Public Class MainWindow
         Key(KeyData)
     End Sub
 
+    ''' <summary>
+    ''' Presses the left mouse button on Target at FromX, moves it to ToX and lets it go there.
+    ''' </summary>
+    Shared Sub Drag(ByVal Target As Control, ByVal FromX As Integer, ByVal ToX As Integer)
+        Invoke(Target, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, FromX, 5, 0))
+        Invoke(Target, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, ToX, 5, 0))
+        Invoke(Target, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, ToX, 5, 0))
+    End Sub
+
     Sub Drop(ByVal ParamArray Files() As String)
         Invoke(Form, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, Files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub

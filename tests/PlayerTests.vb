@@ -72,9 +72,7 @@ Public Class PlayerTests
             App.Open(Make("clip.mpg"))
             Dim Bar As Label = CType(App.Get("MPcontrols.lplayPos"), Label)
             App.Player.Ctlcontrols.currentPosition = 0
-            MainWindow.Invoke(Bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 5, 0))
-            MainWindow.Invoke(Bar, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 100, 5, 0))
-            MainWindow.Invoke(Bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 100, 5, 0))
+            MainWindow.Drag(Bar, 0, 100)
             Assert.Equal(100 * App.Player.currentMedia.duration / Bar.Width, App.Player.Ctlcontrols.currentPosition, 3)
         End Using
     End Sub
