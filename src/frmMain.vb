@@ -1002,6 +1002,12 @@ Public Class frmMain
     End With
   End Sub
 
+  Private Sub lvPositions_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles lvPositions.PreviewKeyDown
+    ' Mono's ListView leaves Shift+Left and Shift+Right to the form, which moves the focus away;
+    ' as input keys they reach lvPositions_KeyUp and tune the end handle.
+    If e.KeyCode = Keys.Left OrElse e.KeyCode = Keys.Right Then e.IsInputKey = True
+  End Sub
+
   Private Sub lvPositions_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvPositions.SelectedIndexChanged
     '
     If Not mAllowListIndexChange Then

@@ -95,13 +95,20 @@ Public Class MainWindow
     End Function
 
     ''' <summary>
-    ''' A key released in the window (KeyPreview), or pressed in a list when one is named.
+    ''' A key released in the window (KeyPreview), or pressed in a list when one is named. As Mono's
+    ''' message loop does, a Shift+arrow key reaches the list's KeyDown only when its PreviewKeyDown
+    ''' marks it as an input key; otherwise the form takes it and moves the focus.
     ''' </summary>
     Sub Key(ByVal KeyData As Keys, Optional ByVal InList As String = Nothing)
+        Dim Args As New KeyEventArgs(KeyData)
+        Dim Preview As New PreviewKeyDownEventArgs(KeyData)
         If InList Is Nothing Then
-            Invoke(Form, "OnKeyUp", New KeyEventArgs(KeyData))
+            Invoke(Form, "OnKeyUp", Args)
         Else
-            Invoke(List(InList), "OnKeyDown", New KeyEventArgs(KeyData))
+            Invoke(List(InList), "OnPreviewKeyDown", Preview)
+            If Preview.IsInputKey OrElse Not Args.Shift OrElse Args.KeyCode < Keys.Left OrElse Args.KeyCode > Keys.Down Then
+                Invoke(List(InList), "OnKeyDown", Args)
+            End If
         End If
     End Sub
 
