@@ -1125,11 +1125,11 @@ Public Class frmMain
       Else
         ipos = .SelectedItems(0).Index
       End If
-      ' Clones go after the first selected item, or after the last item when none is selected,
+      ' Copies go after the first selected item, or after the last item when none is selected,
       ' keeping their copied order. Example: ipos 2 with two copied items fills positions 3 and 4.
-      ' Cloning lets the same copy be pasted repeatedly.
+      ' A new copy each time lets the same copy be pasted repeatedly.
       For jpos = 1 To mItems.Length
-        ii = CType(mItems(jpos - 1).Clone, ListViewItem)
+        ii = CopyItem(mItems(jpos - 1))
         .Items.Insert(ipos + jpos, ii)
       Next
     End With
@@ -1149,13 +1149,25 @@ Public Class frmMain
     Dim newItem As ListViewItem
     '
     With lvControl
-      ' The clone is inserted before the original is removed, so Jump2Pos counts positions as they
-      ' were before the move. A ListViewItem can sit in only one list at a time, hence the clone.
-      newItem = CType(Item.Clone, ListViewItem)
+      ' The copy is inserted before the original is removed, so Jump2Pos counts positions as they
+      ' were before the move. A ListViewItem can sit in only one list at a time, hence the copy.
+      newItem = CopyItem(Item)
       .Items.Insert(Jump2Pos, newItem)
       .Items.Remove(Item)
     End With
   End Sub
+
+  Private Function CopyItem(ByVal Item As ListViewItem) As ListViewItem
+    Dim texts(Item.SubItems.Count - 1) As String
+    Dim i As Integer
+    '
+    ' Made from the item's texts: Mono's Clone leaves the copy's sub-items owned by the original,
+    ' so the copy's End column is laid out on the original's line and never drawn.
+    For i = 0 To Item.SubItems.Count - 1
+      texts(i) = Item.SubItems(i).Text
+    Next
+    Return New ListViewItem(texts)
+  End Function
 
   Private Function CreateHandler(ByVal Extension As String) As Boolean
     '

@@ -26,15 +26,20 @@ Public Class SegmentTests
             App.Open(Make("clip.mpg"))
             App.SetSegments("00:01.000-00:02.000", "00:03.000-00:04.000", "00:05.000-00:06.000")
             Dim Lines As ListView = App.List("lvPositions")
+            ' Each line's End is laid out on that line, so that it is drawn.
+            Dim EndsOnTheirLines As Action = Sub() Assert.All(Lines.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(i.Bounds.Y, i.SubItems(1).Bounds.Y))
             Lines.Items(1).Selected = True
             App.Key(Keys.Control Or Keys.C, "lvPositions")
             Lines.Items(1).Selected = False
             Lines.Items(2).Selected = True
             App.Key(Keys.Control Or Keys.V, "lvPositions")
+            EndsOnTheirLines()
             Assert.Equal({"00:01.000-00:02.000", "00:03.000-00:04.000", "00:05.000-00:06.000", "00:03.000-00:04.000"}, App.Segments())
             App.Key(Keys.F11, "lvPositions")
+            EndsOnTheirLines()
             Assert.Equal({"00:01.000-00:02.000", "00:05.000-00:06.000", "00:03.000-00:04.000", "00:03.000-00:04.000"}, App.Segments())
             App.Key(Keys.F12, "lvPositions")
+            EndsOnTheirLines()
             Assert.Equal({"00:01.000-00:02.000", "00:03.000-00:04.000", "00:05.000-00:06.000", "00:03.000-00:04.000"}, App.Segments())
             App.Key(Keys.Delete, "lvPositions")
             Assert.Equal({"00:01.000-00:02.000", "00:03.000-00:04.000", "00:03.000-00:04.000"}, App.Segments())
@@ -43,6 +48,7 @@ Public Class SegmentTests
             App.Menu("MenuItem10")
             Lines.Items(1).Selected = True
             App.Menu("MenuItem11")
+            EndsOnTheirLines()
             Assert.Equal({"00:03.000-00:04.000", "00:03.000-00:04.000", "00:01.000-00:02.000"}, App.Segments())
         End Using
     End Sub
