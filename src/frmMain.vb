@@ -68,6 +68,9 @@ Public Class frmMain
       Me.chkAuto.Checked = False
     End If
     '
+    ' Mono's scaling by AutoScaleBaseSize leaves the anchored check box beyond the Join tab's right
+    ' edge; placed once at the top right, the anchor keeps it there.
+    Me.chkAuto.Left = tabJoin.Width - chkAuto.Width - 3
     MPcontrols.Player = mPlayer
     MPcontrols.Volume = mPlayer.settings.volume
     rtfTrace.SelectionStart = rtfTrace.TextLength

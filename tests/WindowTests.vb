@@ -38,6 +38,10 @@ Public Class WindowTests
         End Using
         Using App As New MainWindow
             Assert.False(CType(App.Get("chkAuto"), CheckBox).Checked)
+            Dim Join As TabPage = CType(App.Get("tabJoin"), TabPage)
+            CType(App.Get("mainTabs"), TabControl).SelectedTab = Join
+            MainWindow.Pump(0.1)
+            Assert.True(Join.ClientRectangle.Contains(CType(App.Get("chkAuto"), CheckBox).Bounds))
             CType(App.Get("chkAuto"), CheckBox).Checked = True
         End Using
         Using App As New MainWindow
