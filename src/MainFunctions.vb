@@ -14,8 +14,8 @@ Public Class TraceLog
     ''' Path is joined directly, so it must end with a separator.
     ''' </summary>
     Sub Initialize(ByVal Path As String)
-        mName = Path + mName + ".Trace"
         mBackname = Path + mName + "Last.Trace"
+        mName = Path + mName + ".Trace"
 
         ' StreamWriter replaces any existing trace file.
         mTrace = New StreamWriter(mName)
@@ -44,7 +44,7 @@ Public Class MPGhandler
     Overrides Function Save(ByVal Filename As String, ByVal Segments() As Segment, ByVal rtfBox As RichTextBox, Optional ByVal Mode As AbstractMediaHandler.Mode = Editor.AbstractMediaHandler.Mode.SaveSelected) As Boolean
         Dim Result As Boolean
         ' This runs before any command is built from mInFile, mOutFile and mSegments.
-        MyBase.Save(Filename, Segments, rtfBox, AbstractMediaHandler.Mode.SaveSelected)
+        MyBase.Save(Filename, Segments, rtfBox, Mode)
 
         RunConverter("-i " + ControlChars.Quote + mInFile + ControlChars.Quote, rtfBox, True)
         RunConverter(GetSaveCommand, rtfBox, False)
@@ -165,8 +165,8 @@ Public Class MediaTypes
     Function FindFormat(ByVal Extension As String) As Format
         Dim Counter As Integer
         For Counter = 0 To UBound(Formats)
-            ' Array.IndexOf is case-sensitive, so ".MPG" matches no format.
-            If Array.IndexOf(Formats(Counter).Extensions, Extension) > -1 Then
+            ' Extensions are compared in lower case, so ".MPG" finds the MPEG format.
+            If Array.IndexOf(Formats(Counter).Extensions, LCase(Extension)) > -1 Then
                 Return Formats(Counter)
             End If
         Next
@@ -174,7 +174,7 @@ Public Class MediaTypes
 
     Function ExtSupported(ByVal SelectedFormat As Format, ByVal Extension As String) As Boolean
         ' Array.IndexOf throws on a Nothing Extensions array, as in an empty Format.
-        If Array.IndexOf(SelectedFormat.Extensions, Extension) > -1 Then
+        If Array.IndexOf(SelectedFormat.Extensions, LCase(Extension)) > -1 Then
             ExtSupported = True
         Else
             ExtSupported = False
@@ -201,7 +201,7 @@ Public Class ASFhandler
     End Property
 
     Overrides Function Save(ByVal Filename As String, ByVal Segments() As Segment, ByVal rtfBox As RichTextBox, Optional ByVal Mode As AbstractMediaHandler.Mode = Editor.AbstractMediaHandler.Mode.SaveSelected) As Boolean
-        MyBase.Save(Filename, Segments, rtfBox, AbstractMediaHandler.Mode.SaveSelected)
+        MyBase.Save(Filename, Segments, rtfBox, Mode)
         RunConverter(GetSaveCommand, rtfBox, True)
         Return OutputWritten()
     End Function

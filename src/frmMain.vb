@@ -132,6 +132,7 @@ Public Class frmMain
       ResetTrace = True
     Catch ex
       MsgBox("Error with Trace file creation. Exiting" & vbCrLf & ex.Message)
+      Me.Close()
       ResetTrace = False
     End Try
   End Function
@@ -142,12 +143,20 @@ Public Class frmMain
     If lvPositions.Items.Count = 0 Then
       Exit Sub
     End If
+    ' Make sure the last part has an end
+    FinishTheList()
     mnuItem = CType(sender, MenuItem)
     ReDim mPlaySegments(0)
     If mnuItem Is mnuPlaySel Then
       mPlaySegments = GetSegmentArray(AbstractMediaHandler.Mode.SaveSelected)
     Else
       mPlaySegments = GetSegmentArray(AbstractMediaHandler.Mode.DeleteSelected)
+    End If
+    ' Nothing is left to play when the marked parts cover the whole media, and Timer_Tick must not
+    ' look for a segment then.
+    If UBound(mPlaySegments) < 0 Then
+      mPlaySelected = False
+      Exit Sub
     End If
     PlaySelectedSegments()
   End Sub
@@ -176,10 +185,11 @@ Public Class frmMain
     If lvItems.Count = 0 Then
       Exit Sub
     End If
+    ' Make sure the last part has an end, as every selected item needs one
+    FinishTheList()
     ReDim mPlaySegments(lvItems.Count - 1)
     For i = 0 To lvItems.Count - 1
       mPlaySegments(i) = New Segment
-      ' Every selected item must already have an end column.
       mPlaySegments(i).Start = MinToSec(lvItems(i).Text)
       mPlaySegments(i).Finish = MinToSec(lvItems(i).SubItems(1).Text)
     Next
@@ -756,13 +766,15 @@ Public Class frmMain
       Dim mFile, metaFile As String
       Dim ti As IO.FileInfo
       Dim i, j As Integer
+      Dim editHandler As AbstractMediaHandler = mHandler
       '
       If lvFiles.Items.Count = 0 Then
         Exit Sub
       End If
       mFile = lvFiles.Items(0).Text
       ti = New IO.FileInfo(mFile)
-      ' The handler is chosen from the first file's extension and serves every listed part.
+      ' The handler is chosen from the first file's extension and serves every listed part. The
+      ' opened video's handler is put back after the join.
       If Not CreateHandler(ti.Extension) Then
         Exit Sub
       End If
@@ -806,6 +818,7 @@ Public Class frmMain
           End With
         End With
       End If
+      mHandler = editHandler
     Case "Remove"
       If lvFiles.Items.Count = 0 Then
         Exit Sub
@@ -885,8 +898,10 @@ Public Class frmMain
     End If
     If cnt > 0 Then
       ReDim Preserve list(cnt - 1)
+    Else
+      list = Nothing
     End If
-    ' Returns Nothing when at most one file matches; the caller checks for that.
+    ' Returns Nothing when no other supported file matches; the caller checks for that.
     Return list
   End Function
 
@@ -924,7 +939,7 @@ Public Class frmMain
       mAllowListIndexChange = True
       Select Case e.KeyCode
       Case Keys.Delete ' Delete
-        DeleteSelected()
+        DeleteSelected(lvControl)
       Case Keys.F11
         ' A block already at the top cannot move up.
         If .SelectedIndices.Contains(0) Then Exit Sub
@@ -958,14 +973,16 @@ Public Class frmMain
           End If
         Next
       Case Keys.C ' Copy
-        If e.Control Then
+        ' Copy, paste and the fine tuner work on the segment list alone, not on the join list.
+        If e.Control AndAlso lvControl Is lvPositions Then
           CopySelected()
         End If
       Case Keys.V 'Paste
-        If e.Control Then
+        If e.Control AndAlso lvControl Is lvPositions Then
           PasteSelected()
         End If
       Case Keys.Left
+        If lvControl IsNot lvPositions Then Exit Sub
         ' This handler runs on KeyDown for lvPositions, before the list moves its own selection on
         ' the arrow key. The flag stops SelectedIndexChanged from setting the handles back to 20
         ' and 80. Every key event sets it back to True first.
@@ -986,6 +1003,7 @@ Public Class frmMain
         DoFineTunerChanges(sliderEvent)
         FineTuner.Refresh()
       Case Keys.Right
+        If lvControl IsNot lvPositions Then Exit Sub
         mAllowListIndexChange = False ' Update event not done here
         sliderEvent2 = New DoubleSliderEventArgs
         If e.Control Then
@@ -1084,7 +1102,7 @@ Public Class frmMain
 
   Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
     If lvPositions.SelectedItems.Count = 0 Then Exit Sub
-    DeleteSelected()
+    DeleteSelected(lvPositions)
   End Sub
 
   Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
@@ -1094,10 +1112,10 @@ Public Class frmMain
 
 #Region "Private helper functions"
 
-  Private Sub DeleteSelected()
+  Private Sub DeleteSelected(ByVal lvControl As ListView)
     Dim litem As ListViewItem
     '
-    With lvPositions
+    With lvControl
       For Each litem In .SelectedItems
         .Items.Remove(litem)
       Next

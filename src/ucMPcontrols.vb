@@ -121,6 +121,7 @@ Public Class ucMPcontrols
 
         mGraphW = lplayPos.Width - mPenWide
         mGraphH = lplayPos.Height
+        If mBitMap IsNot Nothing Then mBitMap.Dispose()
         mBitMap = Nothing
         mBitMap = New Bitmap(lplayPos.Width, lplayPos.Height, mGraphic)
         mImgGraphics = Graphics.FromImage(mBitMap)
@@ -229,6 +230,7 @@ Public Class ucMPcontrols
 
             'Draw slider
             g.DrawRectangle(mPen, mSliderPos, 2, mSliderW, lplayPos.Height - 6)
+            g.Dispose()
 
         ElseIf mGraphOn = True Then
 
@@ -247,6 +249,7 @@ Public Class ucMPcontrols
             'Draw line
             mPen.Color = Color.Blue
             g.DrawLine(mPen, e.X, 0, e.X, lplayPos.Height)
+            g.Dispose()
         End If
     End Sub
 
@@ -263,6 +266,7 @@ Public Class ucMPcontrols
 
         'Show position
         lPos.Text = SecToMin(mPlayer.Ctlcontrols.currentPosition)
+        g.Dispose()
     End Sub
 
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer.Tick

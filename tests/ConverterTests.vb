@@ -51,12 +51,22 @@ Public Class ConverterTests
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Trash)
         Dim Parts() As String = {Make(Name), Make(Name)}
         Dim Joined As String = NewFile(Name)
-        Using App As New MainWindow, Dialogs As New Answerer(Joined)
-            App.Drop(Parts)
-            App.Press("ToolBar1", "Join")
-            Assert.EndsWith("Success !!", App.Text("rtfTrace").TrimEnd())
-            Assert.InRange(Seconds(Joined), 19.5, 20.6)
-            Assert.Empty(Dialogs.Messages)
+        ' A video of the other format is open for editing, and is saved after the join.
+        Dim Edited As String = Make(If(Name.EndsWith(".mpg"), "edit.wmv", "edit.mpg"))
+        Using App As New MainWindow
+            App.Open(Edited)
+            Using Dialogs As New Answerer(Joined, NewFile(IO.Path.GetFileName(Edited)))
+                App.Drop(Parts)
+                App.Press("ToolBar1", "Join")
+                Assert.EndsWith("Success !!", App.Text("rtfTrace").TrimEnd())
+                Assert.InRange(Seconds(Joined), 19.5, 20.6)
+                Dim Joining As Integer = App.Text("rtfTrace").Length
+                App.SetSegments("00:01.000-00:02.000")
+                App.Menu("mnuSave")
+                Assert.StartsWith(If(Name.EndsWith(".mpg"), "ffmpeg ", "mpgtx "), App.Text("rtfTrace").Substring(Joining).Trim())
+                Assert.EndsWith("Success !!", App.Text("rtfTrace").TrimEnd())
+                Assert.Empty(Dialogs.Messages)
+            End Using
         End Using
         Assert.False(Parts.Any(Function(p) IO.File.Exists(p)))
         Assert.Equal({Name, Name & ".2"}, IO.Directory.GetFiles(Trash & "/Trash/files").Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))

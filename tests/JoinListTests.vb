@@ -7,7 +7,7 @@ Public Class JoinListTests
     <Fact>
     Sub OpenAddsSeveralFilesOrOneFileWithItsLikeNumberedParts()
         Dim First As String = NewFile("part_1.mpg")
-        For Each Name As String In {"part_1.mpg", "part_2.mpg", "part_3.mpg", "partial.txt", "other.mpg"}
+        For Each Name As String In {"part_1.mpg", "part_2.mpg", "part_3.mpg", "partial.txt", "other.mpg", "other.txt", "Take_1.MPG", "Take_2.MPG"}
             IO.File.WriteAllText(IO.Path.Combine(IO.Path.GetDirectoryName(First), Name), "")
         Next
         Using App As New MainWindow
@@ -26,6 +26,13 @@ Public Class JoinListTests
                 App.Press("ToolBar1", "Open")
             End Using
             Assert.Equal({"other.mpg", "part_3.mpg"}, Names(App).OrderBy(Function(n) n))
+            App.Press("ToolBar1", "Clear")
+            For Each Name As String In {"other.mpg", "Take_1.MPG"}
+                Using New Answerer(Name)
+                    App.Press("ToolBar1", "Open")
+                End Using
+            Next
+            Assert.Equal({"other.mpg", "Take_1.MPG", "Take_2.MPG"}, Names(App))
         End Using
     End Sub
 
@@ -44,6 +51,30 @@ Public Class JoinListTests
             Assert.Equal({"clip1.mpg", "clip2.mpg"}, Names(App))
             App.Press("ToolBar1", "Clear")
             Assert.Empty(Names(App))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub KeysInTheJoinListLeaveTheSegmentListAlone()
+        Using App As New MainWindow
+            Dim Files As ListView = App.List("lvFiles")
+            Dim KeyUp As Action(Of Keys) = Sub(k) MainWindow.Invoke(Files, "OnKeyUp", New KeyEventArgs(k))
+            App.Open(Make("clip.mpg"))
+            App.SetSegments("00:01.000-00:02.000")
+            CType(App.Get("mainTabs"), TabControl).SelectedIndex = 2
+            Files.Items.Add("/a/clip1.mpg")
+            Files.Items.Add("/a/clip2.mpg")
+            Files.Items(0).Selected = True
+            KeyUp(Keys.Control Or Keys.C)
+            MainWindow.Invoke(App.Get("SegMenu"), "OnPopup", EventArgs.Empty)
+            Assert.False(CType(App.Get("MenuItem11"), MenuItem).Enabled)
+            App.List("lvPositions").Items(0).Selected = True
+            App.Key(Keys.Control Or Keys.C, "lvPositions")
+            For Each Key As Keys In {Keys.Left, Keys.Shift Or Keys.Right, Keys.Control Or Keys.V, Keys.Delete}
+                KeyUp(Key)
+            Next
+            Assert.Equal({"clip2.mpg"}, Names(App))
+            Assert.Equal({"00:01.000-00:02.000"}, App.Segments())
         End Using
     End Sub
 

@@ -69,19 +69,30 @@ Public Class SegmentTests
             Assert.All(Seen, Sub(p) Assert.True((p >= 7.5 AndAlso p < 8.5) OrElse p >= 9.5, p.ToString()))
             Assert.Contains(Seen, Function(p) p > 9.5)
             Assert.NotEqual(WMPLib.WMPPlayState.wmppsPlaying, App.Player.playState)
+            ' An open last line ends at the media's end, and then nothing may be left to play.
+            App.SetSegments("00:01.000-00:01.400", "00:09.000")
+            App.Menu("mnuPlaySel")
+            Assert.Contains(App.PlayedPositions(3), Function(p) p > 9)
+            App.SetSegments("0")
+            App.Menu("mnuPlayUns")
+            MainWindow.Pump(0.3)
+            Assert.Equal({"0-" & App.Text("statDur")}, App.Segments())
+            Assert.NotEqual(WMPLib.WMPPlayState.wmppsPlaying, App.Player.playState)
         End Using
     End Sub
 
-    <Fact>
-    Sub TestSelectedSegmentPlaysOnlyTheSelectedLine()
+    <Theory>
+    <InlineData("00:03.000-00:03.400", 3, 3.9)>
+    <InlineData("00:09.500", 9.5, 10.2)>
+    Sub TestSelectedSegmentPlaysOnlyTheSelectedLine(ByVal Line As String, ByVal From As Double, ByVal Till As Double)
         Using App As New MainWindow
             App.Open(Make("clip.mpg"))
-            App.SetSegments("00:01.000-00:01.400", "00:03.000-00:03.400")
+            App.SetSegments("00:01.000-00:01.400", Line)
             App.List("lvPositions").Items(1).Selected = True
             App.Menu("mnuTestSeg")
             Dim Seen As List(Of Double) = App.PlayedPositions(3)
             Assert.NotEmpty(Seen)
-            Assert.All(Seen, Sub(p) Assert.InRange(p, 3, 3.9))
+            Assert.All(Seen, Sub(p) Assert.InRange(p, From, Till))
         End Using
     End Sub
 
