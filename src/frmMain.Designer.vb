@@ -34,7 +34,7 @@ Partial Class frmMain
     Me.MenuItem8 = New System.Windows.Forms.MenuItem
     Me.mnuTestSeg = New System.Windows.Forms.MenuItem
     Me.MenuItem5 = New System.Windows.Forms.MenuItem
-    Me.MenuItem6 = New System.Windows.Forms.MenuItem
+    Me.mnuAbout = New System.Windows.Forms.MenuItem
     Me.mnuHelp = New System.Windows.Forms.MenuItem
     Me.dlgOpenFile = New System.Windows.Forms.OpenFileDialog
     Me.statBar = New System.Windows.Forms.StatusBar
@@ -67,9 +67,9 @@ Partial Class frmMain
     Me.colStart = New System.Windows.Forms.ColumnHeader
     Me.colEnd = New System.Windows.Forms.ColumnHeader
     Me.SegMenu = New System.Windows.Forms.ContextMenu
-    Me.MenuItem10 = New System.Windows.Forms.MenuItem
-    Me.MenuItem9 = New System.Windows.Forms.MenuItem
-    Me.MenuItem11 = New System.Windows.Forms.MenuItem
+    Me.mnuDelete = New System.Windows.Forms.MenuItem
+    Me.mnuCopy = New System.Windows.Forms.MenuItem
+    Me.mnuPaste = New System.Windows.Forms.MenuItem
     Me.Splitter1 = New System.Windows.Forms.Splitter
     Me.Timer = New System.Windows.Forms.Timer(Me.components)
     Me.Helper = New System.Windows.Forms.HelpProvider
@@ -177,13 +177,13 @@ Partial Class frmMain
     'MenuItem5
     '
     Me.MenuItem5.Index = 3
-    Me.MenuItem5.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem6, Me.mnuHelp})
+    Me.MenuItem5.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuAbout, Me.mnuHelp})
     Me.MenuItem5.Text = "&Help"
     '
-    'MenuItem6
+    'mnuAbout
     '
-    Me.MenuItem6.Index = 0
-    Me.MenuItem6.Text = "&About"
+    Me.mnuAbout.Index = 0
+    Me.mnuAbout.Text = "&About"
     '
     'mnuHelp
     '
@@ -421,22 +421,22 @@ Partial Class frmMain
     '
     'SegMenu
     '
-    Me.SegMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem10, Me.MenuItem9, Me.MenuItem11})
+    Me.SegMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuDelete, Me.mnuCopy, Me.mnuPaste})
     '
-    'MenuItem10
+    'mnuDelete
     '
-    Me.MenuItem10.Index = 0
-    Me.MenuItem10.Text = "&Delete"
+    Me.mnuDelete.Index = 0
+    Me.mnuDelete.Text = "&Delete"
     '
-    'MenuItem9
+    'mnuCopy
     '
-    Me.MenuItem9.Index = 1
-    Me.MenuItem9.Text = "&Copy"
+    Me.mnuCopy.Index = 1
+    Me.mnuCopy.Text = "&Copy"
     '
-    'MenuItem11
+    'mnuPaste
     '
-    Me.MenuItem11.Index = 2
-    Me.MenuItem11.Text = "&Paste"
+    Me.mnuPaste.Index = 2
+    Me.mnuPaste.Text = "&Paste"
     '
     'Splitter1
     '
@@ -508,7 +508,7 @@ Partial Class frmMain
   Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
   Friend WithEvents mnuTestSeg As System.Windows.Forms.MenuItem
   Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
-  Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+  Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
   Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
   Friend WithEvents dlgOpenFile As System.Windows.Forms.OpenFileDialog
   Friend WithEvents statBar As System.Windows.Forms.StatusBar
@@ -541,9 +541,9 @@ Partial Class frmMain
   Friend WithEvents colStart As System.Windows.Forms.ColumnHeader
   Friend WithEvents colEnd As System.Windows.Forms.ColumnHeader
   Friend WithEvents SegMenu As System.Windows.Forms.ContextMenu
-  Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
-  Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
-  Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
+  Friend WithEvents mnuDelete As System.Windows.Forms.MenuItem
+  Friend WithEvents mnuCopy As System.Windows.Forms.MenuItem
+  Friend WithEvents mnuPaste As System.Windows.Forms.MenuItem
   Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
   Friend WithEvents Timer As System.Windows.Forms.Timer
   Friend WithEvents Helper As System.Windows.Forms.HelpProvider

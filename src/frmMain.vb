@@ -383,7 +383,7 @@ Public Class frmMain
 
 #Region "Tool Item Events"
 
-  Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+  Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
     Dim frmA As New frmAbout
     '
     frmA.ShowDialog()
@@ -1082,30 +1082,30 @@ Public Class frmMain
   Private Sub SegMenu_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles SegMenu.Popup
     '
     If mItems Is Nothing OrElse mItems(0) Is Nothing Then
-      MenuItem11.Enabled = False
+      mnuPaste.Enabled = False
     Else
-      MenuItem11.Enabled = True
+      mnuPaste.Enabled = True
     End If
     If lvPositions.SelectedItems.Count = 0 Then
-      MenuItem9.Enabled = False
-      MenuItem10.Enabled = False
+      mnuCopy.Enabled = False
+      mnuDelete.Enabled = False
     Else
-      MenuItem9.Enabled = True
-      MenuItem10.Enabled = True
+      mnuCopy.Enabled = True
+      mnuDelete.Enabled = True
     End If
   End Sub
 
-  Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+  Private Sub mnuCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
     If lvPositions.SelectedItems.Count = 0 Then Exit Sub
     CopySelected()
   End Sub
 
-  Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
+  Private Sub mnuDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
     If lvPositions.SelectedItems.Count = 0 Then Exit Sub
     DeleteSelected(lvPositions)
   End Sub
 
-  Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
+  Private Sub mnuPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
     PasteSelected()
   End Sub
 #End Region

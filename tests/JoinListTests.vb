@@ -67,7 +67,7 @@ Public Class JoinListTests
             Files.Items(0).Selected = True
             KeyUp(Keys.Control Or Keys.C)
             MainWindow.Invoke(App.Get("SegMenu"), "OnPopup", EventArgs.Empty)
-            Assert.False(CType(App.Get("MenuItem11"), MenuItem).Enabled)
+            Assert.False(CType(App.Get("mnuPaste"), MenuItem).Enabled)
             App.List("lvPositions").Items(0).Selected = True
             App.Key(Keys.Control Or Keys.C, "lvPositions")
             For Each Key As Keys In {Keys.Left, Keys.Shift Or Keys.Right, Keys.Control Or Keys.V, Keys.Delete}

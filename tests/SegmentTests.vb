@@ -44,10 +44,10 @@ Public Class SegmentTests
             App.Key(Keys.Delete, "lvPositions")
             Assert.Equal({"00:01.000-00:02.000", "00:03.000-00:04.000", "00:03.000-00:04.000"}, App.Segments())
             Lines.Items(0).Selected = True
-            App.Menu("MenuItem9")
-            App.Menu("MenuItem10")
+            App.Menu("mnuCopy")
+            App.Menu("mnuDelete")
             Lines.Items(1).Selected = True
-            App.Menu("MenuItem11")
+            App.Menu("mnuPaste")
             EndsOnTheirLines()
             Assert.Equal({"00:03.000-00:04.000", "00:03.000-00:04.000", "00:01.000-00:02.000"}, App.Segments())
         End Using

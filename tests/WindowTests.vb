@@ -52,7 +52,7 @@ Public Class WindowTests
     <Fact>
     Sub AboutShowsTitleAndVersionAndOkCloses()
         Using App As New MainWindow, Dialogs As New Answerer(DialogResult.OK)
-            App.Menu("MenuItem6")
+            App.Menu("mnuAbout")
             Assert.Equal("About|Editor|Version 1.0.0.0|OK", Dialogs.Messages.Single())
         End Using
     End Sub
