@@ -579,7 +579,7 @@ Public Class frmMain
       'no selection done as yet
       ReDim mItems(0)
       ' simulate the Home key
-      mPlayer_KeyUpEvent(mPlayer, New AxWMPLib._WMPOCXEvents_KeyUpEvent(36, 0))
+      mPlayer_KeyUpEvent(mPlayer, New AxWMPLib._WMPOCXEvents_KeyUpEvent(Keys.Home, 0))
       MPcontrols.SetToolbarMode(True)
     Case WMPLib.WMPOpenState.wmposMediaChanging
       statMain.Text = "Changing media file"
@@ -595,11 +595,11 @@ Public Class frmMain
     End If
     '
     Select Case e.nKeyCode
-    Case 36 ' Home
+    Case Keys.Home
       Me.StartSelection()
-    Case 35 ' End
+    Case Keys.End
       EndSelection()
-    Case 46 ' Delete
+    Case Keys.Delete
       ' Same key map as frmMain_KeyUp, for keys reported by the player control. nShiftState 2 is
       ' the Ctrl bit, matching e.Control there.
       If e.nShiftState = 2 Then
@@ -608,28 +608,28 @@ Public Class frmMain
         End If
         lvPositions.Items.RemoveAt(lvPositions.Items.Count - 1)
       End If
-    Case 32 ' Space
+    Case Keys.Space
       If mPlayer.playState <> WMPLib.WMPPlayState.wmppsPaused Then
         mPlayer.Ctlcontrols.pause()
       Else
         mPlayer.Ctlcontrols.play()
       End If
-    Case 37 ' Left
+    Case Keys.Left
       If e.nShiftState = 2 Then
         mPlayer.Ctlcontrols.currentPosition -= 2.0#
       End If
-    Case 39 ' Right
+    Case Keys.Right
       If e.nShiftState = 2 Then
         mPlayer.Ctlcontrols.currentPosition += 2.0#
       End If
-    Case 38 ' Up
+    Case Keys.Up
       If e.nShiftState = 2 Then
         ToggleFastForward()
       ElseIf mPlayer.playState = WMPLib.WMPPlayState.wmppsPlaying Then
         mPlayer.settings.volume += 5
         MPcontrols.Volume = mPlayer.settings.volume
       End If
-    Case 40 ' Down
+    Case Keys.Down
       If e.nShiftState = 2 Then
         ToggleFastReverse()
       ElseIf mPlayer.playState = WMPLib.WMPPlayState.wmppsPlaying Then
@@ -992,11 +992,10 @@ Public Class frmMain
           Exit Sub
         ElseIf e.Shift Then
           sliderEvent.Slider = SelectedSlider.Right
-          ' The limits 0 and 100 match the slider's Minimum and Maximum.
-          FineTuner.RightValue = Math.Max(FineTuner.RightValue - 1, 0)
+          FineTuner.RightValue = Math.Max(FineTuner.RightValue - 1, FineTuner.Minimum)
         Else
           sliderEvent.Slider = SelectedSlider.Left
-          FineTuner.LeftValue = Math.Max(FineTuner.LeftValue - 1, 0)
+          FineTuner.LeftValue = Math.Max(FineTuner.LeftValue - 1, FineTuner.Minimum)
         End If
         sliderEvent.Left = FineTuner.LeftValue
         sliderEvent.Right = FineTuner.RightValue
@@ -1010,10 +1009,10 @@ Public Class frmMain
           Exit Sub
         ElseIf e.Shift Then
           sliderEvent2.Slider = SelectedSlider.Right
-          FineTuner.RightValue = Math.Min(FineTuner.RightValue + 1, 100)
+          FineTuner.RightValue = Math.Min(FineTuner.RightValue + 1, FineTuner.Maximum)
         Else
           sliderEvent2.Slider = SelectedSlider.Left
-          FineTuner.LeftValue = Math.Min(FineTuner.LeftValue + 1, 100)
+          FineTuner.LeftValue = Math.Min(FineTuner.LeftValue + 1, FineTuner.Maximum)
         End If
         sliderEvent2.Left = FineTuner.LeftValue
         sliderEvent2.Right = FineTuner.RightValue
@@ -1044,10 +1043,9 @@ Public Class frmMain
         End With
         ' Set up slider
         FineTuner.Visible = True
-        ' 20 and 80 put the handles exactly on mSelStrt and mSelStop; 80 is Maximum 100 less
-        ' mEditMargin.
+        ' The margins put the handles exactly on mSelStrt and mSelStop.
         FineTuner.LeftValue = mEditMargin
-        FineTuner.RightValue = 80
+        FineTuner.RightValue = FineTuner.Maximum - mEditMargin
         FineTuner.Refresh()
         statStrt.Text = "0 %"
         statEnd.Text = "100 %"
