@@ -42,14 +42,13 @@ Public Class MPGhandler
     End Property
 
     Overrides Function Save(ByVal Filename As String, ByVal Segments() As Segment, ByVal rtfBox As RichTextBox, Optional ByVal Mode As AbstractMediaHandler.Mode = Editor.AbstractMediaHandler.Mode.SaveSelected) As Boolean
-        Dim Result As Boolean
         ' This runs before any command is built from mInFile, mOutFile and mSegments.
         MyBase.Save(Filename, Segments, rtfBox, Mode)
 
         RunConverter("-i " + ControlChars.Quote + mInFile + ControlChars.Quote, rtfBox, True)
         RunConverter(GetSaveCommand, rtfBox, False)
 
-        ' Success needs an output file that exists and is not empty; otherwise Result stays False.
+        ' Success needs an output file that exists and is not empty.
         If File.Exists(mOutFile) Then
             RunConverter("-i " + ControlChars.Quote + mOutFile + ControlChars.Quote, rtfBox, True)
             Dim info As New System.IO.FileInfo(mOutFile)
@@ -58,11 +57,10 @@ Public Class MPGhandler
             End If
         End If
 
-        Return Result
+        Return False
     End Function
 
     Overrides Function Join(ByVal InFiles() As String, ByVal OutFile As String, ByVal rtfbox As System.Windows.Forms.RichTextBox) As Boolean
-        Dim Result As Boolean
         Dim Counter As Integer
 
         MyBase.Join(InFiles, OutFile, rtfbox)
@@ -82,7 +80,7 @@ Public Class MPGhandler
             End If
         End If
 
-        Return Result
+        Return False
     End Function
 
     Private Function GetSaveCommand() As String

@@ -138,16 +138,14 @@ Public Class frmMain
   End Function
 
   Private Sub mnuPlaySel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPlaySel.Click, mnuPlayUns.Click
-    Dim mnuItem As MenuItem
     '
     If lvPositions.Items.Count = 0 Then
       Exit Sub
     End If
     ' Make sure the last part has an end
     FinishTheList()
-    mnuItem = CType(sender, MenuItem)
     ReDim mPlaySegments(0)
-    If mnuItem Is mnuPlaySel Then
+    If sender Is mnuPlaySel Then
       mPlaySegments = GetSegmentArray(AbstractMediaHandler.Mode.SaveSelected)
     Else
       mPlaySegments = GetSegmentArray(AbstractMediaHandler.Mode.DeleteSelected)
@@ -232,7 +230,6 @@ Public Class frmMain
 
   Private Sub SaveOutput(Optional ByVal Mode As AbstractMediaHandler.Mode = AbstractMediaHandler.Mode.SaveSelected)
     Dim fileOutput As String
-    Dim mPath As String
     Dim mSegments() As Segment
     '
     ' Make sure the last part has an end
@@ -254,7 +251,6 @@ Public Class frmMain
         Exit Sub
       End If
       '
-      mPath = AppDomain.CurrentDomain.BaseDirectory
       If Len(fileOutput) > 0 Then
         Me.mainTabs.SelectedTab = tabTrace
         Me.rtfTrace.SelectedText = vbCrLf
@@ -299,7 +295,7 @@ Public Class frmMain
 
   Private Function GetSegmentArray(ByVal Mode As AbstractMediaHandler.Mode) As Segment()
     Dim mSegments() As Segment
-    Dim i, startIndex As Integer
+    Dim i As Integer
     Dim reverse As Integer
     '
     If lvPositions.Items.Count = 0 Then
@@ -728,8 +724,6 @@ Public Class frmMain
 #Region "Tool bar events"
 
   Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
-    Dim resp As String
-    '
     Select Case DirectCast(e.Button.Tag, String)
     Case "Open"
       With dlgOpenFile
@@ -762,7 +756,6 @@ Public Class frmMain
       End With
     Case "Join"
       Dim Segments() As String
-      Dim outputDir As String
       Dim mFile, metaFile As String
       Dim ti As IO.FileInfo
       Dim i, j As Integer
@@ -846,7 +839,7 @@ Public Class frmMain
     Case "Clear"
       lvFiles.Items.Clear()
     Case Else
-      resp = MsgBox("Not implemented yet", MsgBoxStyle.OKOnly, "Member " & e.Button.Tag)
+      MsgBox("Not implemented yet", MsgBoxStyle.OKOnly, "Member " & e.Button.Tag)
     End Select
   End Sub
 
@@ -919,13 +912,9 @@ Public Class frmMain
   Private Sub lvPositions_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvPositions.KeyDown, lvFiles.KeyUp
     Dim lvControl As ListView
     Dim i As Integer
-    Dim j As Integer
     Dim itemCount As Integer
     Dim sliderEvent As DoubleSliderEventArgs
-    Dim sliderEvent2 As DoubleSliderEventArgs
     Dim jumpTo As Integer
-    Dim lhs As Integer
-    Dim rhs As Integer
     '
     lvControl = CType(sender, ListView)
     With lvControl
@@ -1004,19 +993,19 @@ Public Class frmMain
       Case Keys.Right
         If lvControl IsNot lvPositions Then Exit Sub
         mAllowListIndexChange = False ' Update event not done here
-        sliderEvent2 = New DoubleSliderEventArgs
+        sliderEvent = New DoubleSliderEventArgs
         If e.Control Then
           Exit Sub
         ElseIf e.Shift Then
-          sliderEvent2.Slider = SelectedSlider.Right
+          sliderEvent.Slider = SelectedSlider.Right
           FineTuner.RightValue = Math.Min(FineTuner.RightValue + 1, FineTuner.Maximum)
         Else
-          sliderEvent2.Slider = SelectedSlider.Left
+          sliderEvent.Slider = SelectedSlider.Left
           FineTuner.LeftValue = Math.Min(FineTuner.LeftValue + 1, FineTuner.Maximum)
         End If
-        sliderEvent2.Left = FineTuner.LeftValue
-        sliderEvent2.Right = FineTuner.RightValue
-        DoFineTunerChanges(sliderEvent2)
+        sliderEvent.Left = FineTuner.LeftValue
+        sliderEvent.Right = FineTuner.RightValue
+        DoFineTunerChanges(sliderEvent)
         FineTuner.Refresh()
       End Select
     End With

@@ -106,10 +106,7 @@ Public Class ucMPcontrols
     Public Sub Draw()
         'Draw the time line with slider
         Dim mGraphic As Graphics
-        Dim mGraphW, mGraphH As Integer
-        Dim mImgGraphics As Graphics
         Dim mPenGraph As Pen
-        Dim mHeightMultiplier As Double
 
         ' A Bitmap cannot be created with a zero width or height.
         If lplayPos.Height = 0 Then Exit Sub
@@ -119,14 +116,10 @@ Public Class ucMPcontrols
 
         mGraphic.Clear(Color.Beige)
 
-        mGraphW = lplayPos.Width - mPenWide
-        mGraphH = lplayPos.Height
         If mBitMap IsNot Nothing Then mBitMap.Dispose()
         mBitMap = Nothing
         mBitMap = New Bitmap(lplayPos.Width, lplayPos.Height, mGraphic)
-        mImgGraphics = Graphics.FromImage(mBitMap)
         mPenGraph = New Pen(Color.Black, mPenWide)
-        mHeightMultiplier = mGraphH / mGraphW       'Compensates for width of slider image
 
         'Set graph pen and draw
         mPenGraph.Color = Color.Red
@@ -138,7 +131,6 @@ Public Class ucMPcontrols
         mGraphic.DrawRectangle(mPenGraph, mSliderPos, 2, mSliderW, lplayPos.Height - 6)
 
         'Dispose of objects
-        mImgGraphics.Dispose()
         mPenGraph.Dispose()
         mGraphic.Dispose()
     End Sub
@@ -296,8 +288,8 @@ Public Class ucMPcontrols
             ' and a message box shows the error. Fast forward and reverse are only enabled when
             ' the player reports that "rate" is available.
             Try
-                cFFwd.Enabled = CBool(mPlayer.settings.isAvailable("rate"))
-                cFRev.Enabled = CBool(mPlayer.settings.isAvailable("rate"))
+                cFFwd.Enabled = mPlayer.settings.isAvailable("rate")
+                cFRev.Enabled = mPlayer.settings.isAvailable("rate")
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
