@@ -755,8 +755,8 @@ Public Class frmMain
         End If
       End With
     Case "Join"
-      Dim Segments() As String
-      Dim mFile, metaFile As String
+      Dim InFiles() As String
+      Dim mFile, OutFile As String
       Dim ti As IO.FileInfo
       Dim i, j As Integer
       Dim editHandler As AbstractMediaHandler = mHandler
@@ -776,17 +776,17 @@ Public Class frmMain
       dlgSaveFile.FileName = ""
       dlgSaveFile.Filter = mHandler(True) & " |" & "*" & mHandler(False)
       If dlgSaveFile.ShowDialog() = DialogResult.OK Then
-        metaFile = dlgSaveFile.FileName
+        OutFile = dlgSaveFile.FileName
         With lvFiles
-          ReDim Segments(.Items.Count - 1)
+          ReDim InFiles(.Items.Count - 1)
           For i = 0 To .Items.Count - 1
-            Segments(i) = .Items(i).Text
+            InFiles(i) = .Items(i).Text
           Next
           Me.mainTabs.SelectedTab = tabTrace
           Me.rtfTrace.SelectedText = vbCrLf
           With rtfTrace
             Dim k As Integer
-            If mHandler.Join(Segments, metaFile, rtfTrace) Then
+            If mHandler.Join(InFiles, OutFile, rtfTrace) Then
               k = .TextLength
               .SelectedText = vbCrLf & "Success !!" & vbCrLf
               .SelectionStart = k
@@ -796,7 +796,7 @@ Public Class frmMain
               .SelectionLength = 0
               ' The listed sources go to the Recycle Bin only after a successful join.
               For j = 0 To lvFiles.Items.Count - 1
-                TrashFile(Segments(j))
+                TrashFile(InFiles(j))
               Next
             Else
               k = .TextLength
@@ -912,7 +912,7 @@ Public Class frmMain
   Private Sub lvPositions_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvPositions.KeyDown, lvFiles.KeyUp
     Dim lvControl As ListView
     Dim i As Integer
-    Dim itemCount As Integer
+    Dim lastIndex As Integer
     Dim sliderEvent As DoubleSliderEventArgs
     Dim jumpTo As Integer
     '
@@ -924,7 +924,7 @@ Public Class frmMain
       If .SelectedItems.Count = 0 Then
         Exit Sub
       End If
-      itemCount = .SelectedIndices.Count - 1
+      lastIndex = .SelectedIndices.Count - 1
       mAllowListIndexChange = True
       Select Case e.KeyCode
       Case Keys.Delete ' Delete
@@ -935,7 +935,7 @@ Public Class frmMain
         ' F11 moves each contiguous block of selected items up by one by moving the item just
         ' above the block to just after it. Example: with 2 and 3 selected, item 1 goes to
         ' position 4 and the block ends at 1 and 2.
-        jumpTo = .SelectedIndices.Item(itemCount) + 1
+        jumpTo = .SelectedIndices.Item(lastIndex) + 1
         For i = .SelectedIndices.Count - 1 To 0 Step -1 'process backwards otherwise we will be shifting already shifted items
           If i > 0 Then
             If .SelectedIndices(i - 1) <> .SelectedIndices(i) - 1 Then
@@ -952,7 +952,7 @@ Public Class frmMain
         ' Example: with 2 and 3 selected, item 4 is inserted at 2.
         jumpTo = .SelectedIndices(0)
         For i = 0 To .SelectedIndices.Count - 1 'process forwards, otherwise we will be shifting already shifted items
-          If i < itemCount Then
+          If i < lastIndex Then
             If .SelectedIndices(i + 1) <> .SelectedIndices(i) + 1 Then
               JumpItem(lvControl, .Items(.SelectedIndices(i) + 1), jumpTo)
               jumpTo = .SelectedIndices(i + 1)
