@@ -37,7 +37,7 @@ Public Class MainWindow
     End Function
 
     Function Text(ByVal Name As String) As String
-        Return CType([Get](Name), Object).Text
+        Return [Get](Name).Text
     End Function
 
     ReadOnly Property Player() As AxWMPLib.AxWindowsMediaPlayer
